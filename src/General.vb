@@ -352,20 +352,23 @@ Module General
         ' Command() holds only the arguments, not the program path. Splitting on single spaces
         ' ignores quotes, so a quoted path with spaces is split too, and two spaces in a row give
         ' an empty token; main joins the pieces back.
-        Dim commandLine As String = Command()
+        Dim commandLine As String = Interaction.Command()
         Dim parts() As String = commandLine.Split(separator.ToCharArray())
         Return parts
     End Function
 
     Public Sub ShowError(ByVal msg As String)
+        If SupressUI Then Exit Sub
         MessageBox.Show(msg, Description, MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
     Public Sub ShowMessage(ByVal msg As String)
+        If SupressUI Then Exit Sub
         MessageBox.Show(msg, Description, MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
     Public Sub ShowWarning(ByVal msg As String)
+        If SupressUI Then Exit Sub
         MessageBox.Show(msg, Description, MessageBoxButtons.OK, MessageBoxIcon.Warning)
     End Sub
 

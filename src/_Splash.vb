@@ -5,7 +5,7 @@ Public Class _Splash
         Timer1.Interval = 3000 '3 seconds - quickstart before running main form.
         Timer1.Enabled = True
         ' The designer gives PictureBox2 no image; the background is loaded here.
-        PictureBox2.Image = Image.FromFile(app + "\splash.jpg")
+        PictureBox2.Image = Image.FromFile(IO.Path.Combine(app, "splash.jpg"))
         Description.Text = ProductDesc
         TypeVer.Text = ProductType + " " + ProductVer
     End Sub
