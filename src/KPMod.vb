@@ -1,6 +1,41 @@
 Option Compare Text
 
 Public Class KPMod
+    ' Element codes (etype) and support codes (dtype) as read_elements reads them, and the hanger
+    ' types of a hanger support. A name with no code of its own in the file gets -1 or -2, which no
+    ' element carries.
+    Public Const ETYPE_BEND As Integer = 4
+    Public Const ETYPE_MITER As Integer = 5
+    Public Const ETYPE_JOINT_W_FLANGE As Integer = 7
+    Public Const ETYPE_VALVE As Integer = 8
+    Public Const ETYPE_REDUCER As Integer = 9
+    Public Const ETYPE_BELLOW As Integer = 10
+    Public Const ETYPE_HINGE As Integer = 12
+    Public Const ETYPE_BALL_JOINT As Integer = 13
+    Public Const ETYPE_RIGID As Integer = 14
+    Public Const ETYPE_ELASTIC_JOINT As Integer = 15
+    Public Const ETYPE_CVESSEL As Integer = -1
+    Public Const DTYPE_ANCHOR As Integer = 1
+    Public Const DTYPE_SKEWRES As Integer = 3
+    Public Const DTYPE_HANGER As Integer = 4
+    Public Const DTYPE_GUIDE As Integer = 5
+    Public Const DTYPE_LIMIT_STOP As Integer = 6
+    Public Const DTYPE_NOZZLE As Integer = 7
+    Public Const DTYPE_SNUBBER As Integer = 8
+    Public Const DTYPE_END_FORCE As Integer = 10
+    Public Const DTYPE_FLANGE As Integer = 11
+    Public Const DTYPE_BRANCH_SIF As Integer = 12
+    Public Const DTYPE_USER_SIF As Integer = 13
+    Public Const DTYPE_WELD_DET As Integer = 14
+    Public Const DTYPE_CMASS As Integer = 17
+    Public Const DTYPE_HARMONIC_LOAD As Integer = 19
+    Public Const DTYPE_FORCE_SPECTRUM As Integer = 20
+    Public Const DTYPE_LOADPATH As Integer = 21
+    Public Const DTYPE_DOFREECON As Integer = -1
+    Public Const DTYPE_SUSTAIN_LOAD As Integer = -2
+    Public Const HGR_SPRING As Integer = 101
+    Public Const HGR_RIGID As Integer = 102
+    Public Const HGR_VARIABLE As Integer = 103
     Structure XY
         Dim X As Double
         Dim Y As Double
