@@ -67,13 +67,13 @@ Public Class Kp2CsarC
 
     ''' <summary>
     ''' Clicking an empty output box fills it from the input name, swapping .mod for .cii without
-    ''' regard to case; the result is lower-cased.
+    ''' regard to case, so the .cii lands beside the .mod.
     ''' </summary>
     Private Sub tx_csar_MouseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles tx_csar.MouseUp
         '--- If the CAESAR file name is not given
         If tx_csar.Text = "" Then
             '--- if the KP. mod is given the CAESAR file name will be same but with .cii extension. So
-            tx_csar.Text = Replace(LCase(tx_kp.Text), ".mod", ".cii", , , vbTextCompare)
+            tx_csar.Text = Replace(tx_kp.Text, ".mod", ".cii", , , vbTextCompare)
         End If
     End Sub
 

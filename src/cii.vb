@@ -840,9 +840,9 @@ Public Class CII
             Dim str As String
             If Not (result.BOF) And Not (result.EOF) Then
                 If result.Fields(1).Value <> 0 Then
-                    hanger_type = result.Fields(1).Value
+                    Dim table As Integer = result.Fields(1).Value
                     con.Close()
-                    Return hanger_type + hanger_design_option
+                    Return table + hanger_design_option
                 Else
                     str = result.Fields(2).Value
                 End If
@@ -1065,7 +1065,7 @@ Public Class CII
             ReDim Me.f_vector_node1.for_mom(10, 7)
             ReDim Me.f_vector_node2.for_mom(10, 7)
             Dim k As Integer
-            k = 0
+            k = 1
             f_vector_node1.node_number = General.ModFile.element(i).node_number
             f_vector_node1.for_mom(k, 1) = General.decode_force(General.ModFile.element(i).force.fx)
             f_vector_node1.for_mom(k, 2) = General.decode_force(General.ModFile.element(i).force.fy)
