@@ -209,14 +209,14 @@ Module General
                 ' This is set before defaults are loaded and the transfer starts, so everything
                 ' run in this branch sees batch mode.
                 SupressUI = True
-                ' Quotes are removed only after joining, so a quoted path with spaces ends up as
-                ' one plain path.
-                command = command.Replace("""", "")
+                ' Quotes are removed only after joining, and the trailing space after it, so a
+                ' quoted path with spaces ends up as one plain path.
+                command = command.Replace("""", "").TrimEnd()
 
                 KP2CSAR.tx_kp.Text = command
-                ' The output name is the whole input lowercased with every ".mod" replaced, e.g.
-                ' "C:\Jobs\Line1.MOD " becomes "c:\jobs\line1.cii ".
-                KP2CSAR.tx_csar.Text = command.ToLower.Replace(".mod", ".cii")
+                ' The output name is the input with every ".mod" replaced in any case, e.g.
+                ' "/jobs/Line1.MOD" becomes "/jobs/Line1.cii", beside the input.
+                KP2CSAR.tx_csar.Text = Replace(command, ".mod", ".cii", , , vbTextCompare)
                 s_default.load_defaults()
                 KP2CSAR.transfer()
                 ' The licence is released here only on the silent path, after the transfer has

@@ -134,7 +134,7 @@ Public Class Kp2CsarC
                 ' accepts; resetting to 0 would throw.
                 KP2CSAR.S_progress.Value = 1
 
-                Return (True)
+                Return (res_logic)
 
             End If
 

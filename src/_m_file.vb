@@ -32,22 +32,30 @@ Public Class _m_file
         ofd_kp.ShowDialog()
 
         If ofd_kp.FileNames.Length > 0 Then
-            ' This cuts the first selected path at its last backslash, so "C:\models\a.mod" shows
-            ' as "C:\models".
-            n = ofd_kp.FileNames(0).LastIndexOf("\")
+            ' This cuts the first selected path at its last separator, so "/models/a.mod" shows
+            ' as "/models".
+            n = ofd_kp.FileNames(0).LastIndexOf(IO.Path.DirectorySeparatorChar)
             tx_kp.Text = ofd_kp.FileNames(0).Substring(0, n)
         End If
 
     End Sub
 
     Private Sub cmd_Trans_Click(sender As System.Object, e As System.EventArgs) Handles cmd_Trans.Click
+        If Start_license() = False Then Exit Sub
+        transfer()
+    End Sub
+
+    ''' <summary>
+    ''' Converts each chosen file into the output folder through KP2CSAR.transfer(), once the
+    ''' licence is obtained.
+    ''' </summary>
+    Public Sub transfer()
         Dim n As Integer
         Dim j As Integer = 1
 
         ' Any error jumps to L0, which stops the whole batch. Later files are not tried and no log
         ' is written.
         On Error GoTo L0
-        If Start_license() = False Then Exit Sub
 
         ' To transfer the all cii files from CII input files
         If tx_kp.Text = "" Or tx_csar.Text = "" Then
@@ -69,9 +77,9 @@ Public Class _m_file
         If ofd_kp.FileNames.Length > 0 Then
             For n = 0 To UBound(ofd_kp.FileNames)
                 KP2CSAR.tx_kp.Text = ofd_kp.FileNames(n)
-                Dim t As Integer = ofd_kp.FileNames(n).LastIndexOf("\")
-                ' Substring(t) keeps the leading backslash. "C:\in\Pipe1.MOD" with output "D:\out"
-                ' gives "D:\out\pipe1.cii". LCase runs first so the ".mod" match succeeds.
+                Dim t As Integer = ofd_kp.FileNames(n).LastIndexOf(IO.Path.DirectorySeparatorChar)
+                ' Substring(t) keeps the leading separator. "/in/Pipe1.MOD" with output "/out"
+                ' gives "/out/pipe1.cii". LCase runs first so the ".mod" match succeeds.
                 KP2CSAR.tx_csar.Text = tx_csar.Text + LCase(ofd_kp.FileNames(n)).Substring(t).Replace(".mod", ".cii")
                 If (KP2CSAR.transfer() = False) Then
                     ' The array grows by one slot for each failed file, and j is the next free
