@@ -203,7 +203,6 @@ Partial Public Class _Install
     ''' product key, then installs the returned key at once.
     ''' </summary>
     Private Function GetActivationKey()
-        Dim Server As String
         Dim RequestCode As Short = 10000
         Try
             If ValidateInput() = False Then Exit Function
@@ -232,7 +231,7 @@ Partial Public Class _Install
                 Dim F As New MsgForm
                 F.Show()
                 F.Refresh()
-                res = General.License.StartClient(Server, ActvReq, True)
+                res = General.License.StartClient(MasterServer, ActvReq, True)
                 If res.IndexOf("Error") <> -1 Or res.IndexOf("Unknown") <> -1 Then
                     F.Close()
                     MsgBox(res.Replace("Error, ", ""), MsgBoxStyle.Critical, DialogDesc)
@@ -282,7 +281,7 @@ Partial Public Class _Install
             Dim file As String
             Dim line As String
 
-            file = General.app & "\" & mProduct & ".txt"
+            file = IO.Path.Combine(General.app, mProduct & ".txt")
             If file = "" Then
                 Exit Sub
             End If
