@@ -104,7 +104,7 @@ eerr:
     Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
         On Error GoTo eerr
         ' The manual must sit in the app folder. A failure to open it is shown as a message.
-        Process.Start(app & "\kp2cii.pdf")
+        Process.Start(IO.Path.Combine(app, "kp2cii.pdf"))
         Exit Sub
 eerr:
         ShowError(Err.Description)
