@@ -283,6 +283,7 @@ Partial Public Class _Install
         '
         '_Install
         '
+        Me.AutoScale = False
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
         Me.ClientSize = New System.Drawing.Size(492, 302)
         Me.Controls.Add(Me.MoreBtn)

@@ -73,6 +73,7 @@ Partial Class _d_list
         Me.Name = "_d_list"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Select Output Directory"
+        Me.TopMost = True
         Me.ResumeLayout(False)
 
     End Sub
