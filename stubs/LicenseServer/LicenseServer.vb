@@ -24,7 +24,7 @@ Module LicenseServer
                     request.Append(Encoding.UTF8.GetString(buffer, 0, count))
                 Loop Until request.ToString().EndsWith(",<EOF>")
                 Console.WriteLine("Refused: " & request.ToString())
-                Dim reply As Byte() = Encoding.UTF8.GetBytes("Error,No licence is available from this licence server.")
+                Dim reply As Byte() = Encoding.UTF8.GetBytes("Error, No licence is available from this licence server.")
                 stream.Write(reply, 0, reply.Length)
             End Using
         Loop
