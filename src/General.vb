@@ -209,8 +209,8 @@ Module General
                 ' This is set before defaults are loaded and the transfer starts, so everything
                 ' run in this branch sees batch mode.
                 SupressUI = True
-                ' Quotes are removed only after joining, and the trailing space after it, so a
-                ' quoted path with spaces ends up as one plain path.
+                ' Quotes and the trailing space are removed only after joining, so a quoted path
+                ' with spaces ends up as one plain path.
                 command = command.Replace("""", "").TrimEnd()
 
                 KP2CSAR.tx_kp.Text = command
