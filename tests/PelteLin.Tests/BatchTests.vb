@@ -24,7 +24,9 @@ Public Class BatchTests
         Directory.CreateDirectory(folder)
         Call New ModModel().Save(Path.Combine(folder, "Line 1.MOD"))
         Using run = Start("""" & Path.Combine(ProgramFolder(), "PelteLin.exe") & """ """ & Path.Combine(folder, "Line 1.MOD") & """")
-            Assert.True(run.WaitForExit(60000), "the batch run waits for someone")
+            Dim ended = run.WaitForExit(60000)
+            If Not ended Then run.Kill()
+            Assert.True(ended, "the batch run waits for someone")
         End Using
         Assert.Contains("#$ ELEMENTS", IO.File.ReadAllText(Path.Combine(folder, "Line 1.cii")))
         Assert.True(IO.File.Exists(Path.Combine(folder, "Line 1.log")))
@@ -33,15 +35,18 @@ Public Class BatchTests
     <Fact>
     Public Sub BatchStartWithoutArgumentsIsRefused()
         Using run = Start("--trace=M:System.Windows.Forms.MessageBox:Show """ & Path.Combine(ProgramFolder(), "PelteLin.exe") & """")
-            Try
-                Dim line = run.StandardOutput.ReadLine()
-                Do Until line Is Nothing OrElse line.Contains("MessageBox:Show")
-                    line = run.StandardOutput.ReadLine()
-                Loop
-                Assert.Contains("Cannot Initialize Application", line)
-            Finally
-                run.Kill()
-            End Try
+            Dim shown = Threading.Tasks.Task.Run(
+                Function()
+                    Dim line = run.StandardOutput.ReadLine()
+                    Do Until line Is Nothing OrElse line.Contains("MessageBox:Show")
+                        line = run.StandardOutput.ReadLine()
+                    Loop
+                    Return line
+                End Function)
+            Dim answered = shown.Wait(60000)
+            run.Kill()
+            Assert.True(answered, "no message box came up")
+            Assert.Contains("Cannot Initialize Application", shown.Result)
         End Using
     End Sub
 
