@@ -1537,7 +1537,7 @@ Public Class CII
     Public Function i13(ByVal x As Integer) As String
         Return (x.ToString.PadLeft(13))
     End Function
-    Public Function f13_4(ByVal x As Integer) As String
+    Public Function f13_4(ByVal x As Double) As String
         Return (Format(x, "F3").PadLeft(13))
     End Function
 
