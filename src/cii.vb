@@ -237,15 +237,15 @@ Public Class CII
             End If
 
 
-            If cii_load.p1 And cii_load.p1 > 0.001 Then p1 = General.decode_pressure(cii_load.p1)
-            If cii_load.p2 And cii_load.p2 > 0.001 And General.Numtloads > 1 Then p2 = General.decode_pressure(cii_load.p2)
-            If cii_load.p3 And cii_load.p3 > 0.001 And General.Numtloads > 2 Then p3 = General.decode_pressure(cii_load.p3)
-            If cii_load.p4 And cii_load.p4 > 0.001 And General.Numtloads > 3 Then p4 = General.decode_pressure(cii_load.p4)
-            If cii_load.p5 And cii_load.p5 > 0.001 And General.Numtloads > 3 Then p5 = General.decode_pressure(cii_load.p5)
-            If cii_load.p6 And cii_load.p6 > 0.001 And General.Numtloads > 3 Then p6 = General.decode_pressure(cii_load.p6)
-            If cii_load.p7 And cii_load.p7 > 0.001 And General.Numtloads > 3 Then p7 = General.decode_pressure(cii_load.p7)
-            If cii_load.p8 And cii_load.p8 > 0.001 And General.Numtloads > 3 Then p8 = General.decode_pressure(cii_load.p8)
-            If cii_load.p9 And cii_load.p9 > 0.001 And General.Numtloads > 3 Then p9 = General.decode_pressure(cii_load.p9)
+            If CBool(cii_load.p1) And cii_load.p1 > 0.001 Then p1 = General.decode_pressure(cii_load.p1)
+            If CBool(cii_load.p2) And cii_load.p2 > 0.001 And General.Numtloads > 1 Then p2 = General.decode_pressure(cii_load.p2)
+            If CBool(cii_load.p3) And cii_load.p3 > 0.001 And General.Numtloads > 2 Then p3 = General.decode_pressure(cii_load.p3)
+            If CBool(cii_load.p4) And cii_load.p4 > 0.001 And General.Numtloads > 3 Then p4 = General.decode_pressure(cii_load.p4)
+            If CBool(cii_load.p5) And cii_load.p5 > 0.001 And General.Numtloads > 3 Then p5 = General.decode_pressure(cii_load.p5)
+            If CBool(cii_load.p6) And cii_load.p6 > 0.001 And General.Numtloads > 3 Then p6 = General.decode_pressure(cii_load.p6)
+            If CBool(cii_load.p7) And cii_load.p7 > 0.001 And General.Numtloads > 3 Then p7 = General.decode_pressure(cii_load.p7)
+            If CBool(cii_load.p8) And cii_load.p8 > 0.001 And General.Numtloads > 3 Then p8 = General.decode_pressure(cii_load.p8)
+            If CBool(cii_load.p9) And cii_load.p9 > 0.001 And General.Numtloads > 3 Then p9 = General.decode_pressure(cii_load.p9)
 
             If General.Numtloads < 4 And cii_element.dtype = KPMod.DTYPE_SUSTAIN_LOAD Then
                 p4 = max(p1, p2, p3)
@@ -434,7 +434,7 @@ Public Class CII
                     msg = msg + "as the value of the environmental variable SubRigidContWt is set to 'NO'"
                     General.ciifile.write_log(msg)
                 End If
-                If cii_rigid.weight And General.SubRigidContWt Then
+                If CBool(cii_rigid.weight) And General.SubRigidContWt Then
                     Me.weight = General.decode_weight(cii_rigid.weight) - contwt - insweight
                 End If
                 If Me.weight < 0 Then
@@ -474,7 +474,7 @@ Public Class CII
                 Case KPMod.ETYPE_BELLOW
                     Dim cii_bellow As KPMod.bellowss
                     Dim pi As Double
-                    pi = 22 / 7
+                    pi = Math.PI
                     cii_bellow = General.ModFile.element(x).bellow
                     Me.axial_stiffness = General.decode_stiffness(cii_bellow.axial_stiffness)
                     Me.transverse_stiffness = General.decode_stiffness(cii_bellow.lateral_stiffness)
@@ -1735,7 +1735,7 @@ Public Class CII
         diff = compute_direction_cosine(from_xyz, to_xyz)
         Dim distance As Double
         distance = compute_distance(from_xyz, to_xyz)
-        distance = distance - decode_length(0.003937007874015749)
+        distance = distance - decode_length(0.03937007874015748)
         to_xyz.x = distance * diff.x
         to_xyz.y = distance * diff.y
         to_xyz.z = distance * diff.z
@@ -1786,7 +1786,7 @@ Public Class CII
         End If
         Dim etype As Integer
         etype = General.ModFile.element(patm_index).etype
-        If Not etype = KPMod.ETYPE_BEND Or Not etype = KPMod.ETYPE_MITER Or Not etype = KPMod.ETYPE_JOINT_W_FLANGE Or Not etype = 6 Then
+        If Not etype = KPMod.ETYPE_BEND And Not etype = KPMod.ETYPE_MITER And Not etype = KPMod.ETYPE_JOINT_W_FLANGE And Not etype = 6 Then
             Dim xyz As xyz
             xyz = compute_new_ordinate(patm_index, True)
             Me.cii_element(cii_patm_index).dx = xyz.x
@@ -2455,7 +2455,7 @@ Public Class CII
         cii_version.RVERSION = 4.5
         Dim comment As String
         comment = ModFile.element(1).comment_text
-        comment = comment.Remove(0, 8)
+        comment = Left(Mid(comment, 9), 63)
         Dim loop_varis As Integer
         write_header("#$ VERSION")
         Me.write(G13_6(cii_version.GVERSION) + G13_6(cii_version.RVERSION))
