@@ -21,7 +21,7 @@ Public Class Kp2CsarC
     Private Sub cmd_dl2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmd_dl2.Click
         SFDialog.Title = "Select CAESAR II File"
         SFDialog.Filter = "CAESAR II File(*.cii)|*.cii"
-        SFDialog.DefaultExt = "._A"
+        SFDialog.DefaultExt = ".cii"
         SFDialog.FileName = ""
         SFDialog.ShowDialog()
         If Not SFDialog.FileName = "" Then tx_csar.Text = SFDialog.FileName
@@ -80,7 +80,7 @@ Public Class Kp2CsarC
     Private Sub tx_kp_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tx_kp.Leave
 
         '--- If the .mod extender is not given
-        If tx_kp.Text.IndexOf(".mod") = -1 And tx_kp.Text <> "" Then
+        If tx_kp.Text.IndexOf(".mod", StringComparison.OrdinalIgnoreCase) = -1 And tx_kp.Text <> "" Then
             tx_kp.Text = tx_kp.Text & ".mod"
         End If
 
@@ -89,7 +89,7 @@ Public Class Kp2CsarC
 
 
     Private Sub tx_csar_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tx_csar.Leave
-        If tx_csar.Text.IndexOf(".cii") = -1 And tx_csar.Text <> "" Then
+        If tx_csar.Text.IndexOf(".cii", StringComparison.OrdinalIgnoreCase) = -1 And tx_csar.Text <> "" Then
             tx_csar.Text = tx_csar.Text & ".cii"
         End If
     End Sub
@@ -144,6 +144,7 @@ Public Class Kp2CsarC
 
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
         General.ReleaseLicense()
+        MyBase.OnClosing(e)
     End Sub
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)

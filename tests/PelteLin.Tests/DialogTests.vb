@@ -31,5 +31,13 @@ Public Class DialogTests
         KP2CSAR.tx_csar.Text = "/data/Out"
         Raise(KP2CSAR, "tx_csar_Leave")
         Assert.Equal("/data/Out.cii", KP2CSAR.tx_csar.Text)
+
+        ' A name chosen in the file dialog may carry its extension in capitals.
+        KP2CSAR.tx_kp.Text = "/data/Line1.MOD"
+        KP2CSAR.tx_csar.Text = "/data/Line1.CII"
+        Raise(KP2CSAR, "tx_kp_Leave")
+        Raise(KP2CSAR, "tx_csar_Leave")
+        Assert.Equal("/data/Line1.MOD", KP2CSAR.tx_kp.Text)
+        Assert.Equal("/data/Line1.CII", KP2CSAR.tx_csar.Text)
     End Sub
 End Class
