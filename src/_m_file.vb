@@ -93,7 +93,11 @@ Public Class _m_file
         End If
         If (ofd_kp.FileNames.Length > 0) Then
             write_transfer_log()
-            MsgBox("Browse the file " & tx_csar.Text & "\Transfer.log" & " to view the files not processed", MsgBoxStyle.Information, product_name)
+            If UBound(tlog) > 0 Then
+                MsgBox("Browse the file " & tx_csar.Text & "\Transfer.log" & " to view the files not processed", MsgBoxStyle.Information, product_name)
+            Else
+                MsgBox("All the files are processed", MsgBoxStyle.Information, product_name)
+            End If
             progress.Value = 0
         End If
 
@@ -110,6 +114,7 @@ L0:
 
     Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
         ReleaseLicense()
+        MyBase.OnClosing(e)
     End Sub
 
     Protected Overrides Sub OnLoad(e As System.EventArgs)
