@@ -20,6 +20,7 @@ Public Class Read_write
         Fname = filename
         F_stream = New IO.FileStream(Fname, IO.FileMode.Open)
         BiRead = New IO.BinaryReader(F_stream)
+        Try
 
 
         ' The checks below test Version right after this read.
@@ -190,8 +191,10 @@ Public Class Read_write
             KP2CSAR.S_progress.PerformStep()
         End If
 
-        ' The stream is closed only after the last block has been read.
+        ' The stream is closed after the last block has been read, or when a reader fails.
+        Finally
         F_stream.Close()
+        End Try
 
         Return (True)
 
@@ -209,6 +212,7 @@ Public Class Read_write
 
         ' OpenMode.Output creates the file or overwrites an existing one.
         FileOpen(kp_fn, cii_fname, OpenMode.Output, OpenAccess.Write)
+        Try
         ciifile.assign_element_block()
         KP2CSAR.S_progress.PerformStep()
         ciifile.assign_node_numbers()
@@ -263,7 +267,9 @@ Public Class Read_write
         ciifile.write_node_details()
         KP2CSAR.S_progress.PerformStep()
 
+        Finally
         FileClose(kp_fn)
+        End Try
 
 
         ' The error log is written after the .cii file is closed.

@@ -41,6 +41,7 @@ Public Class _s_default
         If Not DBRec.EOF And Not DBRec.BOF Then
             hanger_type = DBRec.Fields(0).Value
         End If
+        DBCon.Close()
     End Sub
 
     Private Sub Material_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Material.SelectedIndexChanged
@@ -66,6 +67,7 @@ Public Class _s_default
         If Not DBRec.EOF And Not DBRec.BOF Then
             material_type = DBRec.Fields(0).Value
         End If
+        DBCon.Close()
 
     End Sub
 
