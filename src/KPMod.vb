@@ -2759,88 +2759,88 @@ Public Class KPMod
 
             '--------------------------------------------------'ends of the branch.................................................................
             Select Case element(i).etype
-                Case 18                                 'ELEMENT_NOTE
+                Case COMMENT                            'ELEMENT_NOTE
                     fread.Read(element(i).comment_text, 80)
 
-                Case 2                                  'ELEMENT_END1
-                Case 1                                  'ELEMENT_END2
-                Case 3
+                Case LOC                                'ELEMENT_END1
+                Case FROM                               'ELEMENT_END2
+                Case PIPE
                     'centre
-                Case 4 '//Bend
+                Case BEND
                     element(i).bend.read()
-                Case 5 '//miter_bend
+                Case MITER_BEND
                     element(i).miter_bend.read()
-                Case 6 '//jpipe
+                Case JPIPE
                     element(i).jpipe.read()
-                Case 7 '//jbend
+                Case JBEND
                     element(i).jbend.read()
-                Case 8 '//valve
+                Case VALVE
                     element(i).valve.read()
-                Case 9 '//reducer
+                Case REDUCER
                     element(i).reducer.read()
-                Case 10 '//bellows
+                Case BELLOWS
                     element(i).bellow.read()
-                Case 11 '//slipjoint
+                Case SLIP
                     element(i).slip.read()
-                Case 12 '//hinge
+                Case HINGE
                     element(i).hinge.read()
-                Case 13 '//ball joint
+                Case BALL
                     element(i).ball.read()
-                Case 14 '//rigid (dist,section,load)
+                Case RIGID '//rigid (dist,section,load)
                     element(i).rigid.read(i)
-                Case 15 '//elastic element
+                Case ELASTIC
                     element(i).elastic.read()
-                Case 16 '//cut short pipe
+                Case CUT_PIPE
                     element(i).cut_pipe.read()
-                Case 17 '//beam
+                Case BEAM
                     element(i).beam.read()
-                Case 19 '//tie rod
+                Case TIE_ROD
                     element(i).tie_rod.read()
-                Case 20 '//hydrotest_load
+                Case HYDROTEST_LOAD
                     element(i).hydrotest_load.read()
             End Select                              'element[i].type..
 
             Select Case element(i).dtype
-                Case 1                                  'NODE_ANCHOR
+                Case ANCHOR
                     element(i).anchor.read()
 
-                Case 21
+                Case GENERIC_SUPPORT
                     element(i).generic_support.read()
 
-                Case 2                                  'NODE_RESTRAINT
+                Case RESTRAINT
                     element(i).restraint.read()
-                Case 3                                  'NODE_SKEWED_RESTRAINT
+                Case SKEWED_RESTRAINT
                     element(i).skewed_restraint.read()
-                Case 6                                  'NODE_LIMIT_STOP
+                Case LIMIT_STOP
                     element(i).limit_stop.read()
-                Case 4                                  'NODE_HANGER
+                Case HANGER
                     element(i).hanger.read()
-                Case 5                                  'NODE_GUIDE
+                Case GUIDE
                     element(i).guide.read()
-                Case 7                                  'NODE_NOZZLE
+                Case NOZZLE
                     element(i).Nozzle.read()
-                Case 8                                  'NODE_SNUBBER
+                Case SNUBBER
                     element(i).snubber.read()
-                Case 16                                 'NODE_FORCE_MOMENT
+                Case FORCE
                     element(i).force.read()
-                Case 17                                 'NODE_CENTER_MASS
+                Case CMASS
                     element(i).cmass.read()
-                Case 11                                 'NODE_FLANGE
+                Case FLANGE
                     element(i).flange.read()
-                Case 14                                 'NODE_WELD
+                Case WELD
                     element(i).weld.read()
-                Case 12                                 'NODE_BRANCH_SIF
+                Case BRANCH_SIF
                     element(i).branch_sif.read()
-                Case 13                                 'NODE_SIF
+                Case USER_SIF
                     element(i).user_sif.read()
-                Case 15                                 'NODE_NODE
-                Case 10
+                Case THREADED_JOINT
+                Case END_CAP
                     '//not used in version 5, this space was age from valve...
-                Case 18                                 'NODE_TMV
+                Case TIME_VARYING_LOAD
                     element(i).time_varying_load.read()
-                Case 19                                 'NODE_HARMONIC_LOADS
+                Case HARMONIC_LOAD
                     element(i).harmonic_load.read()
-                Case 20                                 'NODE_FORCE_SPECTRUM
+                Case FORCE_SPECTRUM_LOAD
                     element(i).force_spectrum_load.read()
             End Select
         Next
