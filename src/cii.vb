@@ -163,7 +163,7 @@ Public Class CII
             Dim k As Integer
             Dim hydro As Double
             For k = 1 To i Step 1
-                If General.ModFile.element(k).etype = 20 Then
+                If General.ModFile.element(k).etype = HYDROTEST_LOAD Then
                     hydro = General.decode_pressure(General.ModFile.element(k).hydrotest_load.pressure)
                 End If
             Next k
@@ -175,7 +175,7 @@ Public Class CII
             Dim cii_section As KPMod.sections
             Dim cii_load As KPMod.Loads
             cii_element = General.ModFile.element(i)
-            If etype = 6 Then
+            If etype = JPIPE Then
                 cii_material = General.ModFile.Mat(mat_index(cii_element.jpipe.jmaterial))
                 cii_section = General.ModFile.section(section_index(cii_element.jpipe.jsection))
                 cii_load = General.ModFile.load(load_index(cii_element.jpipe.jload))
@@ -211,7 +211,7 @@ Public Class CII
             End If
             ins_thk = General.decode_length(cii_section.insulation_thk)
             ca = General.decode_length(cii_section.corrosion_allowance)
-            If etype = 15 Then
+            If etype = KPMod.ETYPE_ELASTIC_JOINT Then
                 t1 = General.decode_temp(General.Ref_Temp)
                 If General.Numtloads > 1 Then t2 = General.decode_temp(General.Ref_Temp)
                 If General.Numtloads > 2 Then t3 = General.decode_temp(General.Ref_Temp)
@@ -347,7 +347,7 @@ Public Class CII
                     End If
 
                     Me.node1 = General.ModFile.element(x).node_number + 10000
-                    If General.ModFile.element(x).miter_bend.type = 1 Then
+                    If General.ModFile.element(x).miter_bend.type = CLOSELY_SPACED Then
                         Me.m_cuts = 3.0
                     Else
                         Me.m_cuts = 2.0
@@ -551,7 +551,7 @@ Public Class CII
             For i = 1 To General.Numelements Step 1
                 Dim cii_elt As KPMod.Elements
                 cii_elt = General.ModFile.element(i)
-                If cii_elt.node_number = number And cii_elt.etype = 17 Then
+                If cii_elt.node_number = number And cii_elt.etype = BEAM Then
                     Return True
                 End If
             Next i
@@ -610,7 +610,7 @@ Public Class CII
                     End If
                 End If
 
-            ElseIf kp_type = 2 Then
+            ElseIf kp_type = RESTRAINT Then
                 If restype = "X" Then
                     type = 2.0
                     Me.x = 1.0
@@ -857,7 +857,7 @@ Public Class CII
             For i = 1 To General.Numelements Step 1
                 Dim cii_elt As KPMod.Elements
                 cii_elt = General.ModFile.element(i)
-                If cii_elt.node_number = number And cii_elt.etype = 17 Then
+                If cii_elt.node_number = number And cii_elt.etype = BEAM Then
                     Return True
                 End If
             Next i
@@ -878,7 +878,7 @@ Public Class CII
             Dim cii_hanger As KPMod.hangers
             cii_hanger = General.ModFile.element(x).hanger
             all_load_variation = cii_hanger.load_variation
-            If Not cii_hanger.type = 101 And Not cii_hanger.type = 103 Then
+            If Not cii_hanger.type = KPMod.HGR_SPRING And Not cii_hanger.type = KPMod.HGR_VARIABLE Then
                 hanger_table = get_cii_hanger(cii_hanger.type)
             End If
             node_number = find_node_number(General.ModFile.element(x).node_number)
@@ -1198,46 +1198,46 @@ Public Class CII
                     Dim cii_branch_sif As KPMod.branch_sifs
                     cii_branch_sif = General.ModFile.element(i).branch_sif
                     Select Case cii_branch_sif.type
-                        Case 1
+                        Case WELDING_TEE
                             intersection_1.node_number = General.ModFile.element(i).node_number
                             intersection_1.type = 3.0
-                        Case 2
+                        Case REINFORCED_TEE
                             intersection_1.node_number = General.ModFile.element(i).node_number
                             intersection_1.type = 1.0
                             intersection_1.pad_thk = General.decode_length(cii_branch_sif.value1)
-                        Case 3
+                        Case UNREINFORCED_TEE
                             intersection_1.node_number = General.ModFile.element(i).node_number
                             intersection_1.type = 2.0
-                        Case 6
+                        Case WELDOLET
                             intersection_1.node_number = General.ModFile.element(i).node_number
                             intersection_1.type = 5.0
-                        Case 4
+                        Case EXTRUDED_TEE
                             intersection_1.node_number = General.ModFile.element(i).node_number
                             intersection_1.type = 6.0
-                        Case 5
+                        Case SWEEPOLET
                             intersection_1.node_number = General.ModFile.element(i).node_number
                             intersection_1.type = 4.0
-                        Case 9
+                        Case BRANCH_CONNECTION
                             intersection_1.node_number = General.ModFile.element(i).node_number
                             intersection_1.type = 17.0
                     End Select
-                Case 15
+                Case THREADED_JOINT
                     intersection_1.node_number = General.ModFile.element(i).node_number
                     intersection_1.type = 11.0
                 Case KPMod.DTYPE_WELD_DET
                     Dim cii_welds As KPMod.welds
                     cii_welds = General.ModFile.element(i).weld
                     Select Case cii_welds.type
-                        Case 1
+                        Case BUTT_WELD
                             intersection_1.node_number = General.ModFile.element(i).node_number
                             intersection_1.type = 7.0
-                        Case 2
+                        Case FILLET_WELD
                             intersection_1.node_number = General.ModFile.element(i).node_number
                             intersection_1.type = 12.0
-                        Case 4
+                        Case TAPERED_TRANSITION
                             intersection_1.node_number = General.ModFile.element(i).node_number
                             intersection_1.type = 10.0
-                        Case 3
+                        Case CONCAVE_FILLET_WELD
                             intersection_1.node_number = General.ModFile.element(i).node_number
                             intersection_1.type = 13.0
                     End Select
@@ -1568,15 +1568,15 @@ Public Class CII
         'For non-pipe elements
         For i = 1 To Numelements Step 1
             et = ModFile.element(i).etype
-            If et = 18 Or _
-                        et = 2 Or _
-                        et = 1 Or _
-                        et = 20 Then
+            If et = COMMENT Or _
+                        et = LOC Or _
+                        et = FROM Or _
+                        et = HYDROTEST_LOAD Then
                 Continue For
-            ElseIf et = 3 Then
-                init_assign_element(i, 3)
-            ElseIf et = 6 Then
-                init_assign_element(i, 3)
+            ElseIf et = PIPE Then
+                init_assign_element(i, PIPE)
+            ElseIf et = JPIPE Then
+                init_assign_element(i, PIPE)
             ElseIf et = KPMod.ETYPE_BEND Then
                 init_assign_element(i, KPMod.ETYPE_BEND)
                 Me.numbend = Me.numbend + 1
@@ -1621,8 +1621,8 @@ Public Class CII
                 Dim r As Boolean
                 r = is_od2_thk2_necessary(i)
                 Me.cii_reducer(Me.numred).assign(i, r)
-            ElseIf et = 11 Then
-                init_assign_element(i, 11)
+            ElseIf et = SLIP Then
+                init_assign_element(i, SLIP)
                 Dim msg As String
                 msg = "Friction Force, Friction Torque and Thrust Area for SLIP at node " + General.ModFile.element(i).node_number.ToString + " is not transferred"
                 write_log(msg)
@@ -1647,15 +1647,15 @@ Public Class CII
                 Me.cii_element(Me.numelt).Exp_jt_pointer = Me.numexpjt
                 ReDim Preserve Me.cii_exp_jt(Me.numexpjt)
                 Me.cii_exp_jt(Me.numexpjt).assign(i, KPMod.ETYPE_ELASTIC_JOINT)
-            ElseIf et = 16 Then
-                init_assign_element(i, 16)
+            ElseIf et = CUT_PIPE Then
+                init_assign_element(i, CUT_PIPE)
             ElseIf et = KPMod.ETYPE_CVESSEL Then
                 init_assign_element(i, KPMod.ETYPE_CVESSEL)
                 Me.numrigid = Me.numrigid + 1
                 Me.cii_element(Me.numelt).Rigid_pointer = Me.numrigid
                 ReDim Preserve Me.cii_rigid(Me.numrigid)
                 Me.cii_rigid(Me.numrigid).assign(i, Me.cii_element(Me.numelt))
-            ElseIf et = 17 Then
+            ElseIf et = BEAM Then
                 Dim msg As String
                 msg = "Beam Element at node " + General.ModFile.element(i).node_number.ToString + " is not transferred"
                 write_log(msg)
@@ -1664,8 +1664,8 @@ Public Class CII
         'For de-coupling of pipe, bend, reducer, valves & rigids 
         For i = 1 To Numelements Step 1
             et = ModFile.element(i).etype
-            If et = 6 Or et = KPMod.ETYPE_JOINT_W_FLANGE Then
-                If et = 6 Then init_assign_element(i, 6)
+            If et = JPIPE Or et = KPMod.ETYPE_JOINT_W_FLANGE Then
+                If et = JPIPE Then init_assign_element(i, JPIPE)
                 If et = KPMod.ETYPE_JOINT_W_FLANGE Then
                     init_assign_element(i, KPMod.ETYPE_JOINT_W_FLANGE)
                     Me.numbend = Me.numbend + 1
@@ -1681,7 +1681,7 @@ Public Class CII
         Dim no As Integer
         Dim i As Integer
         no = ModFile.element(x).node_number
-        If ModFile.element(x).etype = 17 Then
+        If ModFile.element(x).etype = BEAM Then
             no = ModFile.node(ModFile.element(x).ixf).number
         End If
         If no > 10000 And no < 60000 Then
@@ -1786,7 +1786,7 @@ Public Class CII
         End If
         Dim etype As Integer
         etype = General.ModFile.element(patm_index).etype
-        If Not etype = KPMod.ETYPE_BEND And Not etype = KPMod.ETYPE_MITER And Not etype = KPMod.ETYPE_JOINT_W_FLANGE And Not etype = 6 Then
+        If Not etype = KPMod.ETYPE_BEND And Not etype = KPMod.ETYPE_MITER And Not etype = KPMod.ETYPE_JOINT_W_FLANGE And Not etype = JPIPE Then
             Dim xyz As xyz
             xyz = compute_new_ordinate(patm_index, True)
             Me.cii_element(cii_patm_index).dx = xyz.x
@@ -1824,7 +1824,7 @@ Public Class CII
                 Continue For
             ElseIf y = KPMod.DTYPE_SNUBBER Then
                 Continue For
-            ElseIf y = 18 Then
+            ElseIf y = TIME_VARYING_LOAD Then
                 Continue For
             ElseIf y = KPMod.DTYPE_BRANCH_SIF Then
                 k = get_cii_element_index(i)
@@ -1862,7 +1862,7 @@ Public Class CII
                     msg = "USER_SIF at node " + rno.ToString + " is not written to CII."
                     write_log(msg)
                 End If
-            ElseIf y = 15 Then
+            ElseIf y = THREADED_JOINT Then
                 k = get_cii_element_index(i)
                 If Not k = 0 Then
                     Me.numintersection = Me.numintersection + 1
@@ -1890,7 +1890,7 @@ Public Class CII
                     msg = "FLANGE at Node " + rno.ToString + " with mass " + Format(decode_weight(cii_flange.weight), "F3") + " " + Force_desc(Units(5)) + " is not transferred."
                     write_log(msg)
                 End If
-            ElseIf y = 16 Then
+            ElseIf y = FORCE Then
                 k = get_cii_element_index(i)
                 If Not k = 0 Then
                     Me.numforce = Me.numforce + 1
@@ -1936,7 +1936,7 @@ Public Class CII
             ElseIf y = KPMod.DTYPE_HANGER Then
                 Dim kp_hgr As KPMod.hangers
                 kp_hgr = General.ModFile.element(i).hanger
-                If Not kp_hgr.type = 102 Then
+                If Not kp_hgr.type = KPMod.HGR_RIGID Then
                     Me.nohgrs = Me.nohgrs + 1
                     ReDim Preserve Me.cii_hangers(Me.nohgrs)
                     Me.cii_hangers(Me.nohgrs).assign(i)
@@ -2000,7 +2000,7 @@ Public Class CII
         Dim msg As String
         Dim node_no As Integer
         node_no = General.ModFile.element(x).node_number
-        If General.ModFile.element(x).etype = 17 Then
+        If General.ModFile.element(x).etype = BEAM Then
             node_no = General.ModFile.node(General.ModFile.element(x).ixf).number
         End If
         If node_no > 10000 And node_no < 60000 Then
@@ -2117,7 +2117,7 @@ Public Class CII
     Public Function assign_restraint_details(ByVal i As Integer)
         Dim compute As xyz
         Select Case General.ModFile.element(i).dtype
-            Case 2
+            Case RESTRAINT
                 If General.ModFile.element(i).restraint.x Then
                     allot_restraint(i, "X", 0)
                 End If
@@ -2367,7 +2367,7 @@ Public Class CII
         Dim et As Integer
         For i = 1 To Numelements Step 1
             et = ModFile.element(i).etype
-            If et = 17 Then
+            If et = BEAM Then
                 Continue For
             End If
             assign_restraint_details(i)
@@ -2409,7 +2409,7 @@ Public Class CII
 
 
     Function strcat_material(ByVal i As Integer) As String
-        If Me.cii_element(i).element_type = 16 Then
+        If Me.cii_element(i).element_type = CUT_PIPE Then
             If Not ModFile.element(cii_element(i).kp_element_index).cut_pipe.cut_short = 0 Then
                 Return Me.G13_6(18.0)
             Else
@@ -2894,11 +2894,11 @@ Public Class CII
         Dim n As Integer = 0
         write_header("#$ COORDS")
         For i = 1 To Numelements Step 1
-            If ModFile.element(i).etype = 1 Then n = n + 1
+            If ModFile.element(i).etype = FROM Then n = n + 1
         Next
         Me.write(i13(n))
         For i = 1 To Numelements Step 1
-            If ModFile.element(i).etype = 1 Then
+            If ModFile.element(i).etype = FROM Then
                 n = ModFile.element(i).ixn
                 Me.write(i13(ModFile.node(n).number) + _
                          f13_4(decode_length(ModFile.node(n).x)) + _
