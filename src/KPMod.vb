@@ -1698,7 +1698,7 @@ Public Class KPMod
         fread.Read(Z184_Class_Location)
         fread.Read(Z184_Sour_Service)
         fread.Read(Liberal_Allowable)
-        If Piping_Code = 22 And Z184_Sour_Service = True And Version < 1050 Then           'Old canadian file sour
+        If Piping_Code = Z662 And Z184_Sour_Service = True And Version < 1050 Then           'Old canadian file sour
             Z184_Sour_Service = False
             Z184_Class_Location = Z184_Class_Location + 96
         End If
@@ -2289,7 +2289,7 @@ Public Class KPMod
             fread.Read(Mat(i).Circ_Joint_Factor)
             fread.Read(Mat(i).Tensile_Strength)
             If Version <= 1060 Then
-                If Piping_Code = 3 Or Piping_Code = 23 Or Piping_Code = 19 Or Piping_Code = 20 Or Piping_Code = 22 Or (Piping_Code = 1 Or Piping_Code = 7 And Mat(i).Tensile_Strength > 0.0) Then
+                If Piping_Code = B31_3 Or Piping_Code = B31_12 Or Piping_Code = Z183 Or Piping_Code = Z184 Or Piping_Code = Z662 Or (Piping_Code = B31_1 Or Piping_Code = B31_9 And Mat(i).Tensile_Strength > 0.0) Then
                     Mat(i).Yield_Strength = Mat(i).Tensile_Strength
 
                     Mat(i).Tensile_Strength = 0.0
