@@ -882,12 +882,12 @@ Module General
     Public Velocity_desc() As String = {"mph", "kmh", "m/s"}
     Public Elevation_desc() As String = {"ft", "m"}
     'Conversions
-    Public RPD As Double = 0.017453292519943295
+    Public RPD As Double = Math.PI / 180
     Public RIGID_Stiffness As Double = 1.0E+12
     ''' <summary>
     ''' "fti" and "ft" share 1/12, so both turn inches into feet: 120 becomes 10.
     ''' </summary>
-    Public LengthConv() As Double = {0.08333333333333333, 0.08333333333333333, 1.0, 0.0254, 25.4}
+    Public LengthConv() As Double = {1 / 12, 1 / 12, 1.0, 0.0254, 25.4}
     Public DimensionConv() As Double = {1.0, 25.4}
     Public DisplacementConv() As Double = {1.0, 25.4}
     ''' <summary>
@@ -895,7 +895,7 @@ Module General
     ''' </summary>
     Public AngleConv() As Double = {57.295779513, 1.0}
     Public ForceConv() As Double = {1.0, 4.44822, 0.45359237}
-    Public MomentConv() As Double = {0.08333333333333333, 1.0, 0.112985, 0.011521246}
+    Public MomentConv() As Double = {1 / 12, 1.0, 0.112985, 0.011521246}
     ''' <summary>
     ''' This table has no declared type, and neither do the rotational stiffness tables, so they
     ''' hold boxed Doubles and products with them are late-bound.

@@ -633,10 +633,10 @@ Public Class KPMod
             Dim exclude_insulation As Boolean
             If Version > 780 Then fread.Read(exclude_insulation)
 
-            Dim area As Double = 0.7853981633974483 * (ins_diameter ^ 2 - ext_diameter ^ 2)
+            Dim area As Double = Math.PI / 4 * (ins_diameter ^ 2 - ext_diameter ^ 2)
             Dim length As Double = dist(i_elem)
             Dim ins_volume As Double = area * length
-            con_weight = 0.7853981633974483 * (int_diameter ^ 2) * length * 0.03613 * ModFile.load(load_ind).specific_gravity
+            con_weight = Math.PI / 4 * (int_diameter ^ 2) * length * 0.03613 * ModFile.load(load_ind).specific_gravity
             ins_weight = ins_volume * ins_density * 1.75
             If exclude_insulation Then con_weight = 0 : ins_weight = 0
         End Sub

@@ -1735,7 +1735,7 @@ Public Class CII
         diff = compute_direction_cosine(from_xyz, to_xyz)
         Dim distance As Double
         distance = compute_distance(from_xyz, to_xyz)
-        distance = distance - decode_length(0.03937007874015748)
+        distance = distance - decode_length(1 / 25.4)
         to_xyz.x = distance * diff.x
         to_xyz.y = distance * diff.y
         to_xyz.z = distance * diff.z
@@ -1797,9 +1797,9 @@ Public Class CII
             init_assign_element(patm_index, KPMod.ETYPE_RIGID)
             Me.cii_element(Me.numelt).from_node = p
             Me.cii_element(Me.numelt).to_node = e
-            Me.cii_element(Me.numelt).dx = General.decode_length(0.03937007874015748) * xyz.x
-            Me.cii_element(Me.numelt).dy = General.decode_length(0.03937007874015748) * xyz.y
-            Me.cii_element(Me.numelt).dz = General.decode_length(0.03937007874015748) * xyz.z
+            Me.cii_element(Me.numelt).dx = General.decode_length(1 / 25.4) * xyz.x
+            Me.cii_element(Me.numelt).dy = General.decode_length(1 / 25.4) * xyz.y
+            Me.cii_element(Me.numelt).dz = General.decode_length(1 / 25.4) * xyz.z
             Me.numrigid = Me.numrigid + 1
             Me.cii_element(Me.numelt).Rigid_pointer = Me.numrigid
             ReDim Preserve Me.cii_rigid(Me.numrigid)
