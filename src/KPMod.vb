@@ -49,7 +49,7 @@ Public Class KPMod
         Dim z As Double
         Dim ixe As Integer
 
-        Function [read]()
+        Sub [read]()
             fread.Read(number)
             fread.Read(type)
             fread.Read(x)
@@ -57,7 +57,7 @@ Public Class KPMod
             fread.Read(z)
             fread.Read(ixe)
 
-        End Function
+        End Sub
     End Structure
 
     Structure user_sifs
@@ -921,7 +921,7 @@ Public Class KPMod
 
             Return displ_t1 Or displ_t2 Or displ_t3 Or displ_t4 Or displ_t5 Or displ_t6 Or displ_t7 Or displ_t8 Or displ_t9 Or displ_t10 Or displ_seismic Or displ_settlement Or displ_dgn Or displ_seismic2 Or displ_seismic3 Or displ_wind1 Or displ_wind2 Or displ_wind3 Or displ_wind4
         End Function
-        Function read()
+        Sub [read]()
             ReDim Preserve K(22)
             If Version > 900 Then
                 fread.Read(tag, 15)
@@ -969,7 +969,7 @@ Public Class KPMod
                 End If
             End If
 
-        End Function
+        End Sub
     End Structure
 
     Structure restraints

@@ -206,12 +206,12 @@ Public Class Read_write
     ''' file order.
     ''' </summary>
     Public Function Write_cii_file(ByVal cii_fname As String) As Object
-        Dim kp_fn As Integer
+        Dim cii_fn As Integer
 
-        kp_fn = FreeFile()
+        cii_fn = FreeFile()
 
         ' OpenMode.Output creates the file or overwrites an existing one.
-        FileOpen(kp_fn, cii_fname, OpenMode.Output, OpenAccess.Write)
+        FileOpen(cii_fn, cii_fname, OpenMode.Output, OpenAccess.Write)
         Try
         ciifile.assign_element_block()
         KP2CSAR.S_progress.PerformStep()
@@ -268,7 +268,7 @@ Public Class Read_write
         KP2CSAR.S_progress.PerformStep()
 
         Finally
-        FileClose(kp_fn)
+        FileClose(cii_fn)
         End Try
 
 

@@ -313,7 +313,7 @@ Public Class CII
                     Dim max_angle As Double
                     cii_jbend = General.ModFile.element(x).jbend
                     Me.bend_radius = General.decode_length(cii_jbend.jradius)
-                    Me.type = Convert.ToDouble(cii_jbend.jflanges)
+                    Me.type = cii_jbend.jflanges
                     Me.node2 = cii_jbend.node1
                     Me.angle2 = General.decode_angle(cii_jbend.angle1)
                     Me.node3 = cii_jbend.node2
@@ -332,7 +332,7 @@ Public Class CII
                     Dim cii_miter As KPMod.miter_bends
                     cii_miter = General.ModFile.element(x).miter_bend
                     Me.bend_radius = General.decode_length(cii_miter.radius)
-                    Me.type = Convert.ToDouble(cii_miter.flanges)
+                    Me.type = cii_miter.flanges
                     Me.angle2 = General.decode_angle(cii_miter.angle1)
                     Me.node2 = cii_miter.node1
                     Me.angle3 = General.decode_angle(cii_miter.angle2)
@@ -362,7 +362,7 @@ Public Class CII
                         Dim cii_bend As KPMod.Bends
                         cii_bend = General.ModFile.element(x).bend
                         Me.bend_radius = General.decode_length(cii_bend.radius)
-                        Me.type = Convert.ToDouble(cii_bend.flanges)
+                        Me.type = cii_bend.flanges
                         max_angle = General.decode_angle(cii_bend.angle)
                         Me.angle2 = General.decode_angle(cii_bend.angle1)
                         Me.node2 = cii_bend.node1
@@ -375,7 +375,7 @@ Public Class CII
                         Dim cii_jbend As KPMod.jbends
                         cii_jbend = General.ModFile.element(x).jbend
                         Me.bend_radius = General.decode_length(cii_jbend.radius)
-                        Me.type = Convert.ToDouble(cii_jbend.flanges)
+                        Me.type = cii_jbend.flanges
                         Me.node2 = cii_jbend.node1
                         Me.angle2 = General.decode_angle(cii_jbend.angle1)
                         Me.node3 = cii_jbend.node2
@@ -828,10 +828,10 @@ Public Class CII
 
             con = New ADODB.Connection
             result = New ADODB.Recordset
-            Dim string1 As String
-            string1 = Microsoft.VisualBasic.Compatibility.VB6.Support.GetPath() & "\" & "hanger_types.mdb"
+            Dim dbpath As String
+            dbpath = Microsoft.VisualBasic.Compatibility.VB6.Support.GetPath() & "\" & "hanger_types.mdb"
             If con.State = 0 Then
-                con.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & (string1) & ";Persist Security Info=TRUE")
+                con.Open("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & (dbpath) & ";Persist Security Info=TRUE")
             End If
             Dim cmd_string As String
             cmd_string = "select * from hanger where kp_hanger=" & type
@@ -1757,12 +1757,12 @@ Public Class CII
     End Function
 
 
-    Public Function assign_flange_cmass(ByVal ex As Integer) As Boolean
+    Public Function assign_flange_cmass(ByVal kp_index As Integer) As Boolean
         Dim j, k As Integer
         Dim p As Integer
-        p = find_node_number(General.ModFile.element(ex).node_number)
-        Dim ix, patm_index As Integer
-        Dim cii_patm_index As Integer
+        p = find_node_number(General.ModFile.element(kp_index).node_number)
+        Dim ix, prev_index As Integer
+        Dim cii_prev_index As Integer
         Dim e As Integer
         e = get_available_node_number()
         If e > 32000 Then
@@ -1773,28 +1773,28 @@ Public Class CII
         End If
         For ix = 1 To Me.numelt Step 1
             If Me.cii_element(ix).to_node = p Then
-                patm_index = Me.cii_element(ix).kp_element_index
-                cii_patm_index = ix
+                prev_index = Me.cii_element(ix).kp_element_index
+                cii_prev_index = ix
             End If
             If Me.cii_element(ix).from_node = p Then
                 j = Me.cii_element(ix).kp_element_index
                 k = ix
             End If
         Next ix
-        If cii_patm_index = 0 Then
+        If cii_prev_index = 0 Then
             Return False
         End If
         Dim etype As Integer
-        etype = General.ModFile.element(patm_index).etype
+        etype = General.ModFile.element(prev_index).etype
         If Not etype = KPMod.ETYPE_BEND And Not etype = KPMod.ETYPE_MITER And Not etype = KPMod.ETYPE_JOINT_W_FLANGE And Not etype = JPIPE Then
             Dim xyz As xyz
-            xyz = compute_new_ordinate(patm_index, True)
-            Me.cii_element(cii_patm_index).dx = xyz.x
-            Me.cii_element(cii_patm_index).dy = xyz.y
-            Me.cii_element(cii_patm_index).dz = xyz.z
+            xyz = compute_new_ordinate(prev_index, True)
+            Me.cii_element(cii_prev_index).dx = xyz.x
+            Me.cii_element(cii_prev_index).dy = xyz.y
+            Me.cii_element(cii_prev_index).dz = xyz.z
 
-            xyz = compute_direction_cosine(patm_index)
-            init_assign_element(patm_index, KPMod.ETYPE_RIGID)
+            xyz = compute_direction_cosine(prev_index)
+            init_assign_element(prev_index, KPMod.ETYPE_RIGID)
             Me.cii_element(Me.numelt).from_node = p
             Me.cii_element(Me.numelt).to_node = e
             Me.cii_element(Me.numelt).dx = General.decode_length(1 / 25.4) * xyz.x
@@ -1803,7 +1803,7 @@ Public Class CII
             Me.numrigid = Me.numrigid + 1
             Me.cii_element(Me.numelt).Rigid_pointer = Me.numrigid
             ReDim Preserve Me.cii_rigid(Me.numrigid)
-            Me.cii_rigid(Me.numrigid).assign_dtype(ex, Me.cii_element(Me.numelt))
+            Me.cii_rigid(Me.numrigid).assign_dtype(kp_index, Me.cii_element(Me.numelt))
             If k Then Me.cii_element(k).from_node = e
             Return True
         Else
@@ -2456,7 +2456,7 @@ Public Class CII
         Dim comment As String
         comment = ModFile.element(1).comment_text
         comment = Left(Mid(comment, 9), 63)
-        Dim loop_varis As Integer
+        Dim i As Integer
         write_header("#$ VERSION")
         Me.write(G13_6(cii_version.GVERSION) + G13_6(cii_version.RVERSION))
         Me.write(char_10("PROJECT:") + comment + _
@@ -2467,9 +2467,9 @@ Public Class CII
         Me.write(char_10("ANALYST:") + empty_string(63))
         Me.write(empty_string(75))
         Me.write(char_10("NOTES  :") + empty_string(63))
-        For loop_varis = 1 To 53 Step 1
+        For i = 1 To 53 Step 1
             Me.write(empty_string(75))
-        Next loop_varis
+        Next i
     End Function
 
     Public Function write_control_block()
