@@ -1145,7 +1145,6 @@ Public Class KPMod
         Dim displ_settlement As Boolean
         Dim local_anchor As Boolean
         Dim local_disp As Boolean
-        'added displ_dgn...........................
         Dim displ_dgn As Boolean
         Dim displ_seismic2 As Boolean
         Dim displ_seismic3 As Boolean
@@ -1153,7 +1152,6 @@ Public Class KPMod
         Dim displ_wind2 As Boolean
         Dim displ_wind3 As Boolean
         Dim displ_wind4 As Boolean
-        '...............
         Dim displ() As Double 'dimension=116
         Dim spherical As Boolean
         Dim tag As String
