@@ -18,156 +18,156 @@ Partial Class _kp_cii_main
     'It can be modified using the Windows Form Designer.
     'Do not modify it using the code editor.
     Friend WithEvents MainMenu1 As System.Windows.Forms.MainMenu
-    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem5 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem6 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem9 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem11 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem12 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem13 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem14 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem15 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem16 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem17 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem18 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem19 As System.Windows.Forms.MenuItem
-    Public WithEvents MenuItem1 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem7 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_single As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_multiple As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_exit As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_option As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_defaults As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_help As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_manual As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_about As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_file_sep2 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_help_sep As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_file_sep1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_option_sep As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_design As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_extended_range As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_cold_load As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_hot_load As System.Windows.Forms.MenuItem
+    Public WithEvents mnu_file As System.Windows.Forms.MenuItem
+    Friend WithEvents mnu_renew As System.Windows.Forms.MenuItem
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(_kp_cii_main))
         Me.MainMenu1 = New System.Windows.Forms.MainMenu
-        Me.MenuItem1 = New System.Windows.Forms.MenuItem
-        Me.MenuItem2 = New System.Windows.Forms.MenuItem
-        Me.MenuItem14 = New System.Windows.Forms.MenuItem
-        Me.MenuItem3 = New System.Windows.Forms.MenuItem
-        Me.MenuItem12 = New System.Windows.Forms.MenuItem
-        Me.MenuItem4 = New System.Windows.Forms.MenuItem
-        Me.MenuItem5 = New System.Windows.Forms.MenuItem
-        Me.MenuItem6 = New System.Windows.Forms.MenuItem
-        Me.MenuItem15 = New System.Windows.Forms.MenuItem
-        Me.MenuItem16 = New System.Windows.Forms.MenuItem
-        Me.MenuItem17 = New System.Windows.Forms.MenuItem
-        Me.MenuItem18 = New System.Windows.Forms.MenuItem
-        Me.MenuItem19 = New System.Windows.Forms.MenuItem
-        Me.MenuItem8 = New System.Windows.Forms.MenuItem
-        Me.MenuItem7 = New System.Windows.Forms.MenuItem
-        Me.MenuItem9 = New System.Windows.Forms.MenuItem
-        Me.MenuItem13 = New System.Windows.Forms.MenuItem
-        Me.MenuItem11 = New System.Windows.Forms.MenuItem
+        Me.mnu_file = New System.Windows.Forms.MenuItem
+        Me.mnu_single = New System.Windows.Forms.MenuItem
+        Me.mnu_file_sep1 = New System.Windows.Forms.MenuItem
+        Me.mnu_multiple = New System.Windows.Forms.MenuItem
+        Me.mnu_file_sep2 = New System.Windows.Forms.MenuItem
+        Me.mnu_exit = New System.Windows.Forms.MenuItem
+        Me.mnu_option = New System.Windows.Forms.MenuItem
+        Me.mnu_defaults = New System.Windows.Forms.MenuItem
+        Me.mnu_option_sep = New System.Windows.Forms.MenuItem
+        Me.mnu_design = New System.Windows.Forms.MenuItem
+        Me.mnu_extended_range = New System.Windows.Forms.MenuItem
+        Me.mnu_cold_load = New System.Windows.Forms.MenuItem
+        Me.mnu_hot_load = New System.Windows.Forms.MenuItem
+        Me.mnu_help = New System.Windows.Forms.MenuItem
+        Me.mnu_renew = New System.Windows.Forms.MenuItem
+        Me.mnu_manual = New System.Windows.Forms.MenuItem
+        Me.mnu_help_sep = New System.Windows.Forms.MenuItem
+        Me.mnu_about = New System.Windows.Forms.MenuItem
         '
         'MainMenu1
         '
-        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem1, Me.MenuItem5, Me.MenuItem8})
+        Me.MainMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_file, Me.mnu_option, Me.mnu_help})
         '
-        'MenuItem1
+        'mnu_file
         '
-        Me.MenuItem1.Index = 0
-        Me.MenuItem1.MdiList = True
-        Me.MenuItem1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem2, Me.MenuItem14, Me.MenuItem3, Me.MenuItem12, Me.MenuItem4})
-        Me.MenuItem1.Text = "&File"
+        Me.mnu_file.Index = 0
+        Me.mnu_file.MdiList = True
+        Me.mnu_file.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_single, Me.mnu_file_sep1, Me.mnu_multiple, Me.mnu_file_sep2, Me.mnu_exit})
+        Me.mnu_file.Text = "&File"
         '
-        'MenuItem2
+        'mnu_single
         '
-        Me.MenuItem2.Index = 0
-        Me.MenuItem2.Shortcut = System.Windows.Forms.Shortcut.F2
-        Me.MenuItem2.Text = "Transfer &Single mod file"
+        Me.mnu_single.Index = 0
+        Me.mnu_single.Shortcut = System.Windows.Forms.Shortcut.F2
+        Me.mnu_single.Text = "Transfer &Single mod file"
         '
-        'MenuItem14
+        'mnu_file_sep1
         '
-        Me.MenuItem14.Index = 1
-        Me.MenuItem14.Text = "-"
+        Me.mnu_file_sep1.Index = 1
+        Me.mnu_file_sep1.Text = "-"
         '
-        'MenuItem3
+        'mnu_multiple
         '
-        Me.MenuItem3.Index = 2
-        Me.MenuItem3.Shortcut = System.Windows.Forms.Shortcut.F3
-        Me.MenuItem3.Text = "Transfer &Multiple mod files"
+        Me.mnu_multiple.Index = 2
+        Me.mnu_multiple.Shortcut = System.Windows.Forms.Shortcut.F3
+        Me.mnu_multiple.Text = "Transfer &Multiple mod files"
         '
-        'MenuItem12
+        'mnu_file_sep2
         '
-        Me.MenuItem12.Index = 3
-        Me.MenuItem12.Text = "-"
+        Me.mnu_file_sep2.Index = 3
+        Me.mnu_file_sep2.Text = "-"
         '
-        'MenuItem4
+        'mnu_exit
         '
-        Me.MenuItem4.Index = 4
-        Me.MenuItem4.Shortcut = System.Windows.Forms.Shortcut.CtrlX
-        Me.MenuItem4.Text = "E&xit"
+        Me.mnu_exit.Index = 4
+        Me.mnu_exit.Shortcut = System.Windows.Forms.Shortcut.CtrlX
+        Me.mnu_exit.Text = "E&xit"
         '
-        'MenuItem5
+        'mnu_option
         '
-        Me.MenuItem5.Index = 1
-        Me.MenuItem5.MdiList = True
-        Me.MenuItem5.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem6, Me.MenuItem15, Me.MenuItem16})
-        Me.MenuItem5.Text = "&Option"
+        Me.mnu_option.Index = 1
+        Me.mnu_option.MdiList = True
+        Me.mnu_option.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_defaults, Me.mnu_option_sep, Me.mnu_design})
+        Me.mnu_option.Text = "&Option"
         '
-        'MenuItem6
+        'mnu_defaults
         '
-        Me.MenuItem6.Index = 0
-        Me.MenuItem6.MdiList = True
-        Me.MenuItem6.Shortcut = System.Windows.Forms.Shortcut.F4
-        Me.MenuItem6.Text = "Set Default CII &Hangerand Material"
+        Me.mnu_defaults.Index = 0
+        Me.mnu_defaults.MdiList = True
+        Me.mnu_defaults.Shortcut = System.Windows.Forms.Shortcut.F4
+        Me.mnu_defaults.Text = "Set Default CII &Hangerand Material"
         '
-        'MenuItem15
+        'mnu_option_sep
         '
-        Me.MenuItem15.Index = 1
-        Me.MenuItem15.Text = "-"
+        Me.mnu_option_sep.Index = 1
+        Me.mnu_option_sep.Text = "-"
         '
-        'MenuItem16
+        'mnu_design
         '
-        Me.MenuItem16.Index = 2
-        Me.MenuItem16.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem17, Me.MenuItem18, Me.MenuItem19})
-        Me.MenuItem16.Text = "Design &Option for CII Hangers"
+        Me.mnu_design.Index = 2
+        Me.mnu_design.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_extended_range, Me.mnu_cold_load, Me.mnu_hot_load})
+        Me.mnu_design.Text = "Design &Option for CII Hangers"
         '
-        'MenuItem17
+        'mnu_extended_range
         '
-        Me.MenuItem17.Index = 0
-        Me.MenuItem17.Shortcut = System.Windows.Forms.Shortcut.F5
-        Me.MenuItem17.Text = "Extended Range Design"
+        Me.mnu_extended_range.Index = 0
+        Me.mnu_extended_range.Shortcut = System.Windows.Forms.Shortcut.F5
+        Me.mnu_extended_range.Text = "Extended Range Design"
         '
-        'MenuItem18
+        'mnu_cold_load
         '
-        Me.MenuItem18.Index = 1
-        Me.MenuItem18.Shortcut = System.Windows.Forms.Shortcut.F6
-        Me.MenuItem18.Text = "Cold Load Design"
+        Me.mnu_cold_load.Index = 1
+        Me.mnu_cold_load.Shortcut = System.Windows.Forms.Shortcut.F6
+        Me.mnu_cold_load.Text = "Cold Load Design"
         '
-        'MenuItem19
+        'mnu_hot_load
         '
-        Me.MenuItem19.Index = 2
-        Me.MenuItem19.Shortcut = System.Windows.Forms.Shortcut.F7
-        Me.MenuItem19.Text = "Hot Load Centered"
+        Me.mnu_hot_load.Index = 2
+        Me.mnu_hot_load.Shortcut = System.Windows.Forms.Shortcut.F7
+        Me.mnu_hot_load.Text = "Hot Load Centered"
         '
-        'MenuItem8
+        'mnu_help
         '
-        Me.MenuItem8.Index = 2
-        Me.MenuItem8.MdiList = True
-        Me.MenuItem8.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.MenuItem7, Me.MenuItem13, Me.MenuItem9, Me.MenuItem11})
-        Me.MenuItem8.Text = "Help"
+        Me.mnu_help.Index = 2
+        Me.mnu_help.MdiList = True
+        Me.mnu_help.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnu_renew, Me.mnu_help_sep, Me.mnu_manual, Me.mnu_about})
+        Me.mnu_help.Text = "Help"
         '
-        'MenuItem7
+        'mnu_renew
         '
-        Me.MenuItem7.Index = 0
-        Me.MenuItem7.Text = "Renew/Repair Activation Key"
+        Me.mnu_renew.Index = 0
+        Me.mnu_renew.Text = "Renew/Repair Activation Key"
         '
-        'MenuItem9
+        'mnu_manual
         '
-        Me.MenuItem9.Index = 2
-        Me.MenuItem9.Shortcut = System.Windows.Forms.Shortcut.F1
-        Me.MenuItem9.Text = "User's Manual"
+        Me.mnu_manual.Index = 2
+        Me.mnu_manual.Shortcut = System.Windows.Forms.Shortcut.F1
+        Me.mnu_manual.Text = "User's Manual"
         '
-        'MenuItem13
+        'mnu_help_sep
         '
-        Me.MenuItem13.Index = 1
-        Me.MenuItem13.Text = "-"
+        Me.mnu_help_sep.Index = 1
+        Me.mnu_help_sep.Text = "-"
         '
-        'MenuItem11
+        'mnu_about
         '
-        Me.MenuItem11.Index = 3
-        Me.MenuItem11.Shortcut = System.Windows.Forms.Shortcut.CtrlA
-        Me.MenuItem11.Text = "About"
+        Me.mnu_about.Index = 3
+        Me.mnu_about.Shortcut = System.Windows.Forms.Shortcut.CtrlA
+        Me.mnu_about.Text = "About"
         '
         '_kp_cii_main
         '

@@ -8,13 +8,13 @@ Public Class _kp_cii_main
 
     End Sub
 
-    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
+    Private Sub mnu_exit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_exit.Click
         ' End stops the program at once, so the licence must be released before it.
         ReleaseLicense()
         End
     End Sub
 
-    Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
+    Private Sub mnu_single_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_single.Click
         ' The flag is set before the licence check and stays set even when the check fails.
         multiple_file = False
         If Start_license() Then
@@ -26,15 +26,15 @@ Public Class _kp_cii_main
         Splash.Hide()
         'Restore default
         s_default.load_defaults()
-        MenuItem17.Checked = False
-        MenuItem18.Checked = False
-        MenuItem19.Checked = True
+        mnu_extended_range.Checked = False
+        mnu_cold_load.Checked = False
+        mnu_hot_load.Checked = True
         ' Hot Load Centered (400) is the startup choice. Its checkmark must stay in step with
         ' hanger_design_option.
         hanger_design_option = 400
     End Sub
 
-    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
+    Private Sub mnu_multiple_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_multiple.Click
         multiple_file = True
         If Start_license() Then
             m_file.ShowDialog()
@@ -45,43 +45,43 @@ Public Class _kp_cii_main
     ''' Clicking a checked method unchecks it and sets 0, meaning no method. The other two always
     ''' end up unchecked, giving 100, 200, 400 or 0.
     ''' </summary>
-    Private Sub MenuItem17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
-        If MenuItem17.Checked Then
-            MenuItem17.Checked = False
+    Private Sub mnu_extended_range_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_extended_range.Click
+        If mnu_extended_range.Checked Then
+            mnu_extended_range.Checked = False
             hanger_design_option = 0
         Else
-            MenuItem17.Checked = True
+            mnu_extended_range.Checked = True
             hanger_design_option = 100
         End If
-        MenuItem18.Checked = False
-        MenuItem19.Checked = False
+        mnu_cold_load.Checked = False
+        mnu_hot_load.Checked = False
     End Sub
 
-    Private Sub MenuItem18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem18.Click
-        If MenuItem18.Checked Then
-            MenuItem18.Checked = False
+    Private Sub mnu_cold_load_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_cold_load.Click
+        If mnu_cold_load.Checked Then
+            mnu_cold_load.Checked = False
             hanger_design_option = 0
         Else
-            MenuItem18.Checked = True
+            mnu_cold_load.Checked = True
             hanger_design_option = 200
         End If
-        MenuItem17.Checked = False
-        MenuItem19.Checked = False
+        mnu_extended_range.Checked = False
+        mnu_hot_load.Checked = False
     End Sub
 
-    Private Sub MenuItem19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem19.Click
-        MenuItem17.Checked = False
-        MenuItem18.Checked = False
-        If MenuItem19.Checked Then
-            MenuItem19.Checked = False
+    Private Sub mnu_hot_load_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_hot_load.Click
+        mnu_extended_range.Checked = False
+        mnu_cold_load.Checked = False
+        If mnu_hot_load.Checked Then
+            mnu_hot_load.Checked = False
             hanger_design_option = 0
         Else
-            MenuItem19.Checked = True
+            mnu_hot_load.Checked = True
             hanger_design_option = 400
         End If
     End Sub
 
-    Private Sub MenuItem6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click
+    Private Sub mnu_defaults_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_defaults.Click
         On Error GoTo eerr
         s_default.ShowDialog()
         Exit Sub
@@ -97,11 +97,11 @@ eerr:
         End
     End Sub
 
-    Private Sub MenuItem11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem11.Click
+    Private Sub mnu_about_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_about.Click
         frmAbout.ShowDialog()
     End Sub
 
-    Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
+    Private Sub mnu_manual_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_manual.Click
         On Error GoTo eerr
         ' The manual must sit in the app folder. A failure to open it is shown as a message.
         Process.Start(IO.Path.Combine(app, "kp2cii.pdf"))
@@ -110,7 +110,7 @@ eerr:
         ShowError(Err.Description)
     End Sub
 
-    Private Sub MenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnu_security_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         On Error GoTo eerr
         Process.Start(app & "\security.pdf")
         Exit Sub
@@ -118,7 +118,7 @@ eerr:
         ShowError(Err.Description)
     End Sub
 
-    Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem7.Click
+    Private Sub mnu_renew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_renew.Click
         Install.initform()
     End Sub
 End Class

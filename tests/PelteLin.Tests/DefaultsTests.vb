@@ -29,17 +29,17 @@ Public Class DefaultsTests
     <Fact>
     Public Sub EachDesignOptionIsAddedToTheTableNumber()
         hanger_design_option = 0
-        kp_cii_main.MenuItem17.Checked = False
-        kp_cii_main.MenuItem18.Checked = False
-        kp_cii_main.MenuItem19.Checked = False
+        kp_cii_main.mnu_extended_range.Checked = False
+        kp_cii_main.mnu_cold_load.Checked = False
+        kp_cii_main.mnu_hot_load.Checked = False
         Dim model = Supported(4, HangerData(1))
-        kp_cii_main.MenuItem17.PerformClick()
+        kp_cii_main.mnu_extended_range.PerformClick()
         Assert.Equal("101", Tables(Transfer(model)))
-        kp_cii_main.MenuItem18.PerformClick()
+        kp_cii_main.mnu_cold_load.PerformClick()
         Assert.Equal("201", Tables(Transfer(model)))
-        kp_cii_main.MenuItem19.PerformClick()
+        kp_cii_main.mnu_hot_load.PerformClick()
         Assert.Equal("401", Tables(Transfer(model)))
-        kp_cii_main.MenuItem19.PerformClick()
+        kp_cii_main.mnu_hot_load.PerformClick()
         Assert.Equal("1", Tables(Transfer(model)))
     End Sub
 
