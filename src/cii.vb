@@ -473,14 +473,12 @@ Public Class CII
             Select Case etype
                 Case KPMod.ETYPE_BELLOW
                     Dim cii_bellow As KPMod.bellowss
-                    Dim pi As Double
-                    pi = Math.PI
                     cii_bellow = General.ModFile.element(x).bellow
                     Me.axial_stiffness = General.decode_stiffness(cii_bellow.axial_stiffness)
                     Me.transverse_stiffness = General.decode_stiffness(cii_bellow.lateral_stiffness)
                     Me.bending_stiffness = General.decode_cii_rotstiff(General.decode_rotstiff(cii_bellow.bending_stiffness))
                     Me.torsional_stiffness = General.decode_cii_rotstiff(General.decode_rotstiff(cii_bellow.torsional_stiffness))
-                    Me.eff_inside_bellow_diameter = General.decode_length(Math.Sqrt(General.decode_area(cii_bellow.thrust_area) * 4 / pi))
+                    Me.eff_inside_bellow_diameter = General.decode_length(Math.Sqrt(General.decode_area(cii_bellow.thrust_area) * 4 / Math.PI))
 
                 Case KPMod.ETYPE_HINGE
                     Dim cii_hinge As KPMod.hinges
